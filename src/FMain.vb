@@ -28,7 +28,7 @@ Public Class FMain
     ''' </summary>
     Private m_btnActiveWinBtn As TMainWinBtn
 
-    Public Function Loaded() As Boolean
+    Public Function Loaded() As Boolean Implements IMainForm.Loaded
         Return m_bLoaded
     End Function
 
@@ -48,7 +48,7 @@ Public Class FMain
     ''' When v_bNotMdlMgr is True, FModeler windows stay open. Close All uses this. Always returns
     ''' True.
     ''' </summary>
-    Public Function CloseChildForm(ByVal v_bNotMdlMgr As Boolean) As Boolean
+    Public Function CloseChildForm(ByVal v_bNotMdlMgr As Boolean) As Boolean Implements IMainForm.CloseChildForm
         For Each oForm As Form In MdiChildren
             If v_bNotMdlMgr Then
                 If Not pIsMdlMgrForm(oForm) Then

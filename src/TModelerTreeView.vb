@@ -485,10 +485,9 @@ Partial Public Class TModelerTreeView
 
             .AddMenuCopy()
 
-            ' On folders, paste stays enabled only for an empty clipboard (NONE) or FLD_GRP.
+            ' On folders, paste stays enabled only for FLD_GRP.
             Select Case CMainCtrl.MdlCopyInfo.GetElmKind()
-                Case CComElmCopy.EElmKind.NONE, _
-                CComElmCopy.EElmKind.FLD_GRP
+                Case CComElmCopy.EElmKind.FLD_GRP
 
                 Case Else
                     .MenuEnable(CStr(CModelerFolderMnu.EMenu.PASTE)) = False
