@@ -43,7 +43,7 @@ Namespace Models
 
         Public ReadOnly Property NODE() As String
             Get
-                Return pGetRes("Folder", "フォルダ")
+                Return pGetRes("Node", "ノード")
             End Get
         End Property
 
@@ -101,7 +101,7 @@ Namespace Models
 
         Public ReadOnly Property FOLDER() As String
             Get
-                Return pGetRes("Folder", "フォルダ")
+                Return pGetRes("Node", "ノード")
             End Get
         End Property
 

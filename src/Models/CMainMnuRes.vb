@@ -175,7 +175,7 @@ Namespace Models
 
         Public ReadOnly Property TOOL() As String
             Get
-                Return pGetRes("&Tools", "ツール(&T)")
+                Return pGetRes("&Tool", "ツール(&T)")
             End Get
         End Property
 
