@@ -101,7 +101,7 @@ Namespace Models
 
         Public ReadOnly Property FOLDER() As String
             Get
-                Return pGetRes("Node", "ノード")
+                Return pGetRes("Folder", "フォルダ")
             End Get
         End Property
 

@@ -152,6 +152,7 @@ Namespace Models.Mdl
 
         Private Sub pStoreDir(ByVal v_recFolder As CNode, ByVal v_sDirPath As String)
             Directory.CreateDirectory(v_sDirPath)
+            v_recFolder.StoreFolderEffector(v_sDirPath)
             For Each rec As CNode In v_recFolder.ChildNodes
                 If rec.IsFolderNode Then
                     pStoreDir(rec, v_sDirPath & "/" & rec.Nm)
@@ -183,6 +184,7 @@ Namespace Models.Mdl
         End Sub
 
         Private Sub pLoadDir(ByVal v_recFolder As CNode, ByVal v_sDirPath As String)
+            v_recFolder.LoadFolderEffector(v_sDirPath)
             If Directory.Exists(v_sDirPath) = False Then
                 Exit Sub
             End If

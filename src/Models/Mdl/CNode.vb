@@ -353,6 +353,7 @@ Namespace Models.Mdl
         Public Sub StoreToXmlFile()
             If IsFolderNode Then
                 Directory.CreateDirectory(ContsPath)
+                StoreFolderEffector(ContsPath)
                 For Each rec As CNode In m_lstChild
                     rec.StoreToXmlFile()
                 Next
@@ -363,6 +364,25 @@ Namespace Models.Mdl
                 Loop
                 recFile.StoreFile(recFile.ContsPath)
             End If
+        End Sub
+
+        ''' <summary>フォルダのエフェクターを置くファイル(.xml でないのでコンポーネントとして読まれない).</summary>
+        Friend Const FOLDER_EFFECTOR_FILE As String = ".effector"
+
+        ''' <summary>フォルダのエフェクターをそのディレクトリ v_sDirPath に書く(空ならファイルを消す).</summary>
+        Friend Sub StoreFolderEffector(ByVal v_sDirPath As String)
+            Dim sPath As String = Path.Combine(v_sDirPath, FOLDER_EFFECTOR_FILE)
+            If Effector.Text.Length > 0 Then
+                File.WriteAllText(sPath, Effector.Text, New UTF8Encoding(False))
+            ElseIf File.Exists(sPath) Then
+                File.Delete(sPath)
+            End If
+        End Sub
+
+        ''' <summary>フォルダのエフェクターをそのディレクトリ v_sDirPath から読む(無ければ空).</summary>
+        Friend Sub LoadFolderEffector(ByVal v_sDirPath As String)
+            Dim sPath As String = Path.Combine(v_sDirPath, FOLDER_EFFECTOR_FILE)
+            Effector.Text = If(File.Exists(sPath), File.ReadAllText(sPath), "")
         End Sub
 
         ''' <summary>自分(と子)をXMLファイル v_sPath に書く.</summary>
