@@ -154,7 +154,6 @@ Namespace Models
             Try
                 m_oMdlCtrl.StoreMdl(v_sMdlDirPath)
             Catch ex As Exception
-                CMainCtrl.LastError = ex.Message
                 Return False
             End Try
             Return True
@@ -168,7 +167,6 @@ Namespace Models
             Try
                 StoreConf()
             Catch ex As Exception
-                CMainCtrl.LastError = ex.Message
                 Return False
             End Try
             Return StoreMdl()
@@ -182,7 +180,6 @@ Namespace Models
             Try
                 pCodeGen(m_oMdlCtrl.BehaviorRoot, oFileIo)
             Catch ex As Exception
-                CMainCtrl.LastError = ex.Message
                 Return False
             End Try
             Return True
@@ -221,7 +218,6 @@ Namespace Models
             Try
                 pStoreConfTo(Path.Combine(v_sDirPath, v_sPrjFileNm))
             Catch ex As Exception
-                CMainCtrl.LastError = ex.Message
                 Return False
             End Try
             Return StoreMdl(Path.Combine(v_sDirPath, MdlDir))
@@ -259,7 +255,6 @@ Namespace Models
                     UpdateTime = pGet(doc, "UpdateTime", "")
                 End With
             Catch ex As Exception
-                CMainCtrl.LastError = ex.Message
                 Return False
             End Try
             m_sPrjFilePath = Path.GetFullPath(v_sPrjPath)
