@@ -12,10 +12,6 @@ Namespace Models
             MyBase.New()
         End Sub
 
-        Public Sub New(ByVal v_sText As String)
-            MyBase.New(v_sText)
-        End Sub
-
         ''' <summary>ノードが表すオブジェクト</summary>
         Public Property LinkObj() As Object
             Get

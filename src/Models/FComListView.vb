@@ -10,7 +10,6 @@ Namespace Models
         End Enum
 
         Private WithEvents m_lvwList As ListView
-        Private m_eViewMode As EViewMode = EViewMode.PLAIN
 
         Public Sub New()
             MyBase.New()
@@ -27,16 +26,6 @@ Namespace Models
             End With
             Me.Controls.Add(m_lvwList)
         End Sub
-
-        ''' <summary>表示モード</summary>
-        Public Property ViewMode() As EViewMode
-            Get
-                Return m_eViewMode
-            End Get
-            Set(ByVal value As EViewMode)
-                m_eViewMode = value
-            End Set
-        End Property
 
         ''' <summary>一覧(CComMdlViewInfoList)を表示する</summary>
         Public Overrides Sub SetData(ByVal v_oData As Object)

@@ -140,14 +140,6 @@ Namespace Util
             pMakeParentDir(v_sPath)
             File.WriteAllText(v_sPath, v_sConts, pGetWriteEncoding())
         End Sub
-
-        ''' <summary>
-        ''' ファイルをコピーする(上書き、親フォルダが無ければ作る)。
-        ''' </summary>
-        Public Sub CopyFile(ByVal v_sSrcPath As String, ByVal v_sDstPath As String)
-            pMakeParentDir(v_sDstPath)
-            File.Copy(v_sSrcPath, v_sDstPath, True)
-        End Sub
 #End Region
 
 #Region "Private Method"
