@@ -108,7 +108,7 @@ Public Class MainCtrl
         End If
 
         '指定がGPJファイル１つであった旧仕様への対応
-        If sParams.Length = 2 AndAlso sParams(1).ToLower.EndsWith("gpj") = True Then
+        If sParams.Length = 2 AndAlso sParams(1).ToLower.EndsWith("gpj") = True AndAlso sParams(1).StartsWith("-") = False Then
             Return sParams(1)
         End If
 
@@ -536,14 +536,14 @@ Public Class MainCtrl
         PrjOpenedOprt()
         ClearStatusMsg()
 
+        '現在開いているプロジェクトを設定する
+        CMainCtrl.CurPrj = CurPrj
+
         ' Old-model conversion is skipped while the main form is still loading, which covers
         ' opening at startup.
         If CMainCtrl.MainFrm.Loaded() = True Then
             CMainMdlConvert.ConverIfOldMdl(CMainCtrl.CurPrj)
         End If
-
-        '現在開いているプロジェクトを設定する
-        CMainCtrl.CurPrj = CurPrj
 
         Return True
     End Function

@@ -96,13 +96,15 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
-    Public Sub OpenProject_ShowsItsModelAndReportsAFileThatCannotBeRead()
+    Public Sub OpenProject_AfterAFreshStartShowsItsModelAndReportsAFileThatCannotBeRead()
         Dim sDir As String = TestEnv.Start()
         Dim infPrj As PrjInfo = TestEnv.NewPrj(Path.Combine(sDir, "Beta"))
         TestEnv.AddRec(TestEnv.Root(), "Add Node", "Folder1")
         MainCtrl.SavePrj()
-        MainCtrl.ClosePrj()
 
+        ' a fresh start with no project, then File > Open
+        TestEnv.Start()
+        Assert.Null(MainCtrl.CurPrj)
         TestEnv.DlgPath = infPrj.PrjFilePath
         Assert.True(MainCtrl.OpenPrj())
         Assert.Equal("Folder1", TestEnv.Root().Nodes(0).Text)

@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Starts the program as FMain does (MainCtrl.ApStart on a main window), with the user folder in a
+''' Starts the program as FMain does (MainCtrl.ApStart on a main window, then its Shown work), with the user folder in a
 ''' temporary folder, message boxes answered by Answer and file dialogs answered by DlgPath.
 ''' </summary>
 Friend Module TestEnv
@@ -32,6 +32,8 @@ Friend Module TestEnv
         End If
         Main = New FMain
         MainCtrl.ApStart(Main)
+        ' as FMain's Shown handler does once the window is shown, so Loaded() is True
+        Call_(Main, "pAfterInitOprt")
         Return sDir
     End Function
 
