@@ -422,6 +422,7 @@ Partial Class FMain
         'mnuHelpOnline
         '
         Me.mnuHelpOnline.Index = 3
+        Me.mnuHelpOnline.Shortcut = System.Windows.Forms.Shortcut.F1
         Me.mnuHelpOnline.Text = "Online Help"
         '
         'mnuHelpChkNew

@@ -28,8 +28,15 @@ Namespace Util
         ''' アドレスまたはファイルを既定のアプリケーションで開く。
         ''' </summary>
         Public Shared Sub OpenDoc(ByVal v_sUrlOrPath As String)
-            Dim psi As New Diagnostics.ProcessStartInfo(v_sUrlOrPath)
-            psi.UseShellExecute = True
+            Dim psi As Diagnostics.ProcessStartInfo
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                ' Monoのシェル起動はアドレスやフォルダをデスクトップのオープナーに渡さない
+                psi = New Diagnostics.ProcessStartInfo("xdg-open", """" & v_sUrlOrPath & """")
+                psi.UseShellExecute = False
+            Else
+                psi = New Diagnostics.ProcessStartInfo(v_sUrlOrPath)
+                psi.UseShellExecute = True
+            End If
             Diagnostics.Process.Start(psi)
         End Sub
 

@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-''' <summary>Jobs 14, 15 and 18 (options, project configuration, font boxes) and the hidden menus.</summary>
+''' <summary>Jobs 14, 15, 17 and 18 (options, project configuration, help, font boxes) and the hidden menus.</summary>
 Public Class ToolTests
 
     Private Function AddComp(ByVal v_sNm As String, ByVal v_sBeh As String, ByVal v_sCode As String) As CModelerTreeNode
@@ -69,6 +69,27 @@ Public Class ToolTests
         cmbFont.SelectedItem = sOther
         Assert.Equal(sOther, txtCode.GetTextFont().Name)
         Assert.Equal(14.0F, txtCode.GetTextFont().Size)
+    End Sub
+
+    <Fact>
+    Public Sub HelpWebsite_HandsItsAddressToTheDesktopOpener()
+        Dim sDir As String = TestEnv.Start()
+        Dim sOut As String = Path.Combine(sDir, "opened.txt")
+        Dim sOpener As String = Path.Combine(sDir, "xdg-open")
+        File.WriteAllText(sOpener, "#!/bin/sh" & vbLf & "echo ""$1"" > """ & sOut & """.tmp && mv """ & sOut & ".tmp"" """ & sOut & """" & vbLf)
+        Diagnostics.Process.Start("chmod", "+x " & sOpener).WaitForExit()
+        Dim sPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", sDir & ":" & sPath)
+        Try
+            Call_(TestEnv.Main, "mnuHelp_Website_Click", Nothing, EventArgs.Empty)
+        Finally
+            Environment.SetEnvironmentVariable("PATH", sPath)
+        End Try
+        For i As Integer = 1 To 100
+            If File.Exists(sOut) Then Exit For
+            Threading.Thread.Sleep(50)
+        Next
+        Assert.Equal(CMainFileRes.Inst.URL_WEBSITE, TestEnv.ReadAll(sOut).Trim())
     End Sub
 
     <Fact>
