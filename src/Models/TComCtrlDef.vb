@@ -83,6 +83,8 @@ Namespace Models
         Public Sub SetTextFont(ByVal v_oFont As Font)
             If m_ctlInner IsNot Nothing Then
                 m_ctlInner.Font = v_oFont
+                ' Monoはフォント変更後の複数行テキストを次のレイアウトまで全面に戻さない
+                Me.PerformLayout()
             Else
                 Me.Font = v_oFont
             End If

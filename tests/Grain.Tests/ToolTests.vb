@@ -52,23 +52,29 @@ Public Class ToolTests
     End Sub
 
     <Fact>
-    Public Sub FontBoxes_ChangeTheFontOfTheTextControlThatLastHadTheFocus()
+    Public Sub FontBoxes_ChangeTheFontOfTheTextControlThatLastHadTheFocusWhichStillFillsItsWindow()
         Dim sDir As String = TestEnv.Start()
         Call_(TestEnv.Main, "pInitWindow")   ' FMain's Load: it fills the font name list
         TestEnv.NewPrj(Path.Combine(sDir, "Font"))
+        TestEnv.Main.Show()
         TestEnv.ClickMenu(TestEnv.AddRec(TestEnv.Root(), "Add Component", "Comp"), CComWordRes.Inst.CODE_VIEW)
         Dim frmCode As FrmCodeView = TestEnv.Main.MdiChildren.OfType(Of FrmCodeView)().Single()
         Dim txtCode As TComTxtSngl = Ctl(Of TComTxtSngl)(frmCode, "m_txtCode")
-        TestEnv.Main.SetCurText(txtCode)
+        Dim txtInner As TextBox = Ctl(Of TextBox)(txtCode, "m_txtText")
+        Assert.True(txtInner.Focus())
+        Application.DoEvents()
 
-        Ctl(Of ToolStripComboBox)(TestEnv.Main, "tmuFontSize").SelectedItem = "14"
-        Assert.Equal(14.0F, txtCode.GetTextFont().Size)
+        Dim cmbSize As ToolStripComboBox = Ctl(Of ToolStripComboBox)(TestEnv.Main, "tmuFontSize")
+        cmbSize.SelectedItem = "20"
+        cmbSize.SelectedItem = "10"
+        Assert.Equal(10.0F, txtCode.GetTextFont().Size)
+        Assert.Equal(txtCode.ClientRectangle, txtInner.Bounds)
 
         Dim cmbFont As ToolStripComboBox = Ctl(Of ToolStripComboBox)(TestEnv.Main, "tmuFont")
         Dim sOther As String = cmbFont.Items.Cast(Of String)().First(Function(s) s <> txtCode.GetTextFont().Name)
         cmbFont.SelectedItem = sOther
         Assert.Equal(sOther, txtCode.GetTextFont().Name)
-        Assert.Equal(14.0F, txtCode.GetTextFont().Size)
+        Assert.Equal(10.0F, txtCode.GetTextFont().Size)
     End Sub
 
     <Fact>
