@@ -7,7 +7,7 @@ Namespace Models
         Inherits FBaseEdit
 
 #Region "Declarations"
-        Private m_recData As CNode = Nothing
+        Private WithEvents m_recData As CNode = Nothing
         Private m_txtNm As TComTxtSngl
         Private m_txtDscn As TComTxtSngl
         Private m_chkIsClass As TComChkDef
@@ -168,6 +168,14 @@ Namespace Models
             lbl.Height = 18
             Return lbl
         End Function
+#End Region
+
+#Region "Event handle"
+        ' レコードの更新(ツリーでの名前の変更・置換)にタイトルと名前欄を合わせる
+        Private Sub m_recData_DtUpdate(ByVal v_recData As CNode) Handles m_recData.DtUpdate
+            pSetFormTitle(v_recData.Nm)
+            m_txtNm.Text = v_recData.Nm
+        End Sub
 #End Region
     End Class
 End Namespace

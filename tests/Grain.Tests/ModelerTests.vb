@@ -220,6 +220,19 @@ Public Class ModelerTests
     End Sub
 
     <Fact>
+    Public Sub EditForm_ItsTitleFollowsARenameInTheTree()
+        Dim sDir As String = TestEnv.Start()
+        TestEnv.NewPrj(Path.Combine(sDir, "M"))
+        Dim ndComp As CModelerTreeNode = TestEnv.AddRec(TestEnv.Root(), "Add Component", "Comp")
+        Dim frmComp As FBaseEditRec = ModelerUi.Opened(Of FBaseEditRec)(Sub() TestEnv.ClickMenu(ndComp, "Edit"))
+
+        Assert.True(TestEnv.EndEdit(ndComp, "Core"))
+        Assert.Equal("Core", frmComp.Text)
+        Assert.Equal("Core", CType(frmComp.Tag, TMainWinBtn).Title)
+        Assert.Equal("Core", Ctl(Of TComTxtSngl)(frmComp, "m_txtNm").Text)
+    End Sub
+
+    <Fact>
     Public Sub Effector_TextIsKeptWithTheRecordAfterSaveAndReopen()
         Dim sDir As String = TestEnv.Start()
         Dim infPrj As PrjInfo = TestEnv.NewPrj(Path.Combine(sDir, "M"))
