@@ -23,10 +23,11 @@ Namespace Util
             End Property
 
             ''' <summary>
-            ''' 要素名。
+            ''' 要素名(空のツリーなら "")。
             ''' </summary>
             Public ReadOnly Property Nm() As String
                 Get
+                    If m_elm Is Nothing Then Return ""
                     Return m_elm.Name
                 End Get
             End Property
@@ -67,7 +68,7 @@ Namespace Util
         End Class
 
         ''' <summary>
-        ''' XML ファイルを読み込み、ルート要素を返す(読めなければ Nothing)。
+        ''' XML ファイルを読み込み、ルート要素を返す(読めなければ空のツリー)。
         ''' </summary>
         Public Function LoadData(ByVal v_sPath As String) As NodeTree
             Try
@@ -75,7 +76,7 @@ Namespace Util
                 doc.Load(v_sPath)
                 Return New NodeTree(doc.DocumentElement)
             Catch ex As Exception
-                Return Nothing
+                Return New NodeTree(Nothing)
             End Try
         End Function
 
