@@ -146,6 +146,36 @@ Namespace Models
                 Return pGetRes("Code", "コード")
             End Get
         End Property
+
+        Public ReadOnly Property DSCN() As String
+            Get
+                Return pGetRes("Description", "説明")
+            End Get
+        End Property
+
+        Public ReadOnly Property CLASS_KIND() As String
+            Get
+                Return pGetRes("Class", "クラス")
+            End Get
+        End Property
+
+        Public ReadOnly Property INCLUDE() As String
+            Get
+                Return pGetRes("Include", "インクルード")
+            End Get
+        End Property
+
+        Public ReadOnly Property PATH() As String
+            Get
+                Return pGetRes("Path", "パス")
+            End Get
+        End Property
+
+        Public ReadOnly Property NOTE() As String
+            Get
+                Return pGetRes("Note", "備考")
+            End Get
+        End Property
 #End Region
 
     End Class

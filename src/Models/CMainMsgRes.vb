@@ -131,6 +131,12 @@ Namespace Models
                 Return pGetRes("Select the platform model file.", "プラットフォームモデルのファイルを指定してください。")
             End Get
         End Property
+
+        Public Shared ReadOnly Property PF_MDL_IMPORTED() As String
+            Get
+                Return pGetRes("Platform model imported.", "プラットフォームモデルをインポートしました。")
+            End Get
+        End Property
 #End Region
 
     End Class

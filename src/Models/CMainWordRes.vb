@@ -172,6 +172,122 @@ Namespace Models
                 Return pGetRes("External Output Data Count", "外部出力データ数")
             End Get
         End Property
+
+        Public ReadOnly Property PRJ_INF() As String
+            Get
+                Return pGetRes("Information", "情報")
+            End Get
+        End Property
+
+        Public ReadOnly Property MDL_DIRS() As String
+            Get
+                Return pGetRes("Model folders", "モデルフォルダ")
+            End Get
+        End Property
+
+        Public ReadOnly Property PRJ_NM() As String
+            Get
+                Return pGetRes("Project name", "プロジェクト名")
+            End Get
+        End Property
+
+        Public ReadOnly Property PRJ_FILE() As String
+            Get
+                Return pGetRes("Project file", "プロジェクトファイル")
+            End Get
+        End Property
+
+        Public ReadOnly Property JAVA_LIKE() As String
+            Get
+                Return pGetRes("Java-like language", "Java系の言語")
+            End Get
+        End Property
+
+        Public ReadOnly Property ENCODING_ID() As String
+            Get
+                Return pGetRes("Source encoding (code page)", "文字コード(コードページ)")
+            End Get
+        End Property
+
+        Public ReadOnly Property MDL_DIR() As String
+            Get
+                Return pGetRes("Model folder", "モデルフォルダ")
+            End Get
+        End Property
+
+        Public ReadOnly Property GEN_DIR() As String
+            Get
+                Return pGetRes("Generated source folder", "生成ソースのフォルダ")
+            End Get
+        End Property
+
+        Public ReadOnly Property BUILD_CMD() As String
+            Get
+                Return pGetRes("Build command", "ビルドコマンド")
+            End Get
+        End Property
+
+        Public ReadOnly Property LOAD_CMD() As String
+            Get
+                Return pGetRes("Load command", "ロードコマンド")
+            End Get
+        End Property
+
+        Public ReadOnly Property BUILD_DELY() As String
+            Get
+                Return pGetRes("Build delay (ms)", "ビルドの待ち時間(ms)")
+            End Get
+        End Property
+
+        Public ReadOnly Property FIND_WHAT() As String
+            Get
+                Return pGetRes("Find what", "検索する文字列")
+            End Get
+        End Property
+
+        Public ReadOnly Property REPLACE_WITH() As String
+            Get
+                Return pGetRes("Replace with", "置換後の文字列")
+            End Get
+        End Property
+
+        Public ReadOnly Property LOCAL_ID() As String
+            Get
+                Return pGetRes("Local ID", "ローカルID")
+            End Get
+        End Property
+
+        Public ReadOnly Property LOCAL_EDITOR_ID() As String
+            Get
+                Return pGetRes("Local Editor ID", "ローカル編集者ID")
+            End Get
+        End Property
+
+        Public Function NOT_IN(ByVal v_sPrjNm As String) As String
+            Return CMsgMgr.MakeMsg(pGetRes("Not in %1", "%1にない"), v_sPrjNm, "", "")
+        End Function
+
+        Public Function NAME_DIFFERS(ByVal v_sNm As String) As String
+            Return CMsgMgr.MakeMsg(pGetRes("Name differs: %1", "名前が違う: %1"), v_sNm, "", "")
+        End Function
+
+        Public ReadOnly Property KIND_DIFFERS() As String
+            Get
+                Return pGetRes("Kind differs", "種類が違う")
+            End Get
+        End Property
+
+        Public ReadOnly Property CODE_DIFFERS() As String
+            Get
+                Return pGetRes("Code differs", "コードが違う")
+            End Get
+        End Property
+
+        Public ReadOnly Property OTHER_MDL() As String
+            Get
+                Return pGetRes("the other model", "もう一方のモデル")
+            End Get
+        End Property
 #End Region
 
     End Class

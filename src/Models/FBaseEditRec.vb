@@ -25,12 +25,12 @@ Namespace Models
             m_txtNm.ReadOnly = True
             m_txtDscn = New TComTxtSngl
             m_chkIsClass = New TComChkDef
-            m_chkIsClass.Text = "Class"
+            m_chkIsClass.Text = CComWordRes.Inst.CLASS_KIND
             m_chkIsClass.Height = 22
-            m_lblInclude = pNewLabel("Include")
+            m_lblInclude = pNewLabel(CComWordRes.Inst.INCLUDE)
             m_txtInclude = New TComTxtSngl
             m_txtInclude.Multiline = True
-            m_lblCode = pNewLabel("Code")
+            m_lblCode = pNewLabel(CComWordRes.Inst.CODE)
             m_txtCode = New TComTxtSngl
             m_txtCode.Multiline = True
 
@@ -38,7 +38,7 @@ Namespace Models
             Dim pnlMain As New Panel
             pnlMain.Dock = DockStyle.Fill
             pnlMain.Padding = New Padding(6)
-            Dim aCtrl() As Control = {pNewLabel("Name"), m_txtNm, pNewLabel("Description"), m_txtDscn, _
+            Dim aCtrl() As Control = {pNewLabel(CComWordRes.Inst.NAME), m_txtNm, pNewLabel(CComWordRes.Inst.DSCN), m_txtDscn, _
                                       m_chkIsClass, m_lblInclude, m_txtInclude, m_lblCode}
             For Each ctl As Control In aCtrl
                 ctl.Dock = DockStyle.Top

@@ -21,8 +21,8 @@ Namespace Models
                 .FullRowSelect = True
                 .MultiSelect = False
                 .HideSelection = False
-                .Columns.Add("Path", 300)
-                .Columns.Add("Note", 240)
+                .Columns.Add(CComWordRes.Inst.PATH, 300)
+                .Columns.Add(CComWordRes.Inst.NOTE, 240)
             End With
             Me.Controls.Add(m_lvwList)
         End Sub

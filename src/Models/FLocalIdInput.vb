@@ -15,10 +15,10 @@ Namespace Models
             Me.MaximizeBox = False
             Me.MinimizeBox = False
             Me.StartPosition = FormStartPosition.CenterParent
-            Me.Text = "Local ID"
+            Me.Text = CMainWordRes.Inst.LOCAL_ID
 
             Dim lblId As New Label
-            lblId.Text = "Local Editor ID"
+            lblId.Text = CMainWordRes.Inst.LOCAL_EDITOR_ID
             lblId.Location = New System.Drawing.Point(8, 10)
             lblId.Size = New System.Drawing.Size(250, 18)
             m_txtId = New TComTxtSngl

@@ -29,21 +29,21 @@ Namespace Models
             Me.FormBorderStyle = FormBorderStyle.FixedDialog
             Me.StartPosition = FormStartPosition.CenterParent
             tabBase.SetBounds(6, 6, 440, 188)
-            tabBase.TabPages.Add("Information")
-            tabBase.TabPages.Add("Model folders")
+            tabBase.TabPages.Add(CMainWordRes.Inst.PRJ_INF)
+            tabBase.TabPages.Add(CMainWordRes.Inst.MDL_DIRS)
             numEncodingId.Maximum = 65535
             numBuildDely.Maximum = 600000
             txtPrjNm.ReadOnly = True
             txtPrjFile.ReadOnly = True
-            pAddRow(0, 0, "Project name", txtPrjNm)
-            pAddRow(0, 1, "Project file", txtPrjFile)
-            pAddRow(0, 2, "Java-like language", chkJavaLike)
-            pAddRow(0, 3, "Source encoding (code page)", numEncodingId)
-            pAddRow(1, 0, "Model folder", txtMdlDir)
-            pAddRow(1, 1, "Generated source folder", txtGenDir)
-            pAddRow(1, 2, "Build command", txtBuildCmd)
-            pAddRow(1, 3, "Load command", txtLoadCmd)
-            pAddRow(1, 4, "Build delay (ms)", numBuildDely)
+            pAddRow(0, 0, CMainWordRes.Inst.PRJ_NM, txtPrjNm)
+            pAddRow(0, 1, CMainWordRes.Inst.PRJ_FILE, txtPrjFile)
+            pAddRow(0, 2, CMainWordRes.Inst.JAVA_LIKE, chkJavaLike)
+            pAddRow(0, 3, CMainWordRes.Inst.ENCODING_ID, numEncodingId)
+            pAddRow(1, 0, CMainWordRes.Inst.MDL_DIR, txtMdlDir)
+            pAddRow(1, 1, CMainWordRes.Inst.GEN_DIR, txtGenDir)
+            pAddRow(1, 2, CMainWordRes.Inst.BUILD_CMD, txtBuildCmd)
+            pAddRow(1, 3, CMainWordRes.Inst.LOAD_CMD, txtLoadCmd)
+            pAddRow(1, 4, CMainWordRes.Inst.BUILD_DELY, numBuildDely)
             Me.Controls.Add(tabBase)
             tabBase.SelectedIndex = v_eTab
         End Sub

@@ -24,8 +24,8 @@ Namespace Models
             txtReplace.ScrollBars = ScrollBars.Vertical
             lblFind.SetBounds(12, 14, 90, 20)
             lblReplace.SetBounds(12, 22 + iHeight, 90, 20)
-            lblFind.Text = "Find what"
-            lblReplace.Text = "Replace with"
+            lblFind.Text = CMainWordRes.Inst.FIND_WHAT
+            lblReplace.Text = CMainWordRes.Inst.REPLACE_WITH
             txtFind.SetBounds(102, 12, 336, iHeight)
             txtReplace.SetBounds(102, 20 + iHeight, 336, iHeight)
             lblReplace.Visible = (v_eMode <> CMainCtrl.ESrchMode.SEARCH)

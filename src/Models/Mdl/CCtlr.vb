@@ -292,7 +292,7 @@ Namespace Models.Mdl
             End If
             SetMdlChanged()
             If v_bWithMsg Then
-                CMsgMgr.ViewInfo("Platform model imported.", "", "", "")
+                CMsgMgr.ViewInfo(CMainMsgRes.PF_MDL_IMPORTED, "", "", "")
             End If
         End Sub
 
@@ -318,16 +318,16 @@ Namespace Models.Mdl
                 Dim rec As CNode = dicMe(sKey)
                 Dim sNote As String = ""
                 If dicOther.ContainsKey(sKey) = False Then
-                    sNote = "Not in " & pPrjNm(v_ctlOther)
+                    sNote = CMainWordRes.Inst.NOT_IN(pPrjNm(v_ctlOther))
                 Else
                     Dim recOther As CNode = dicOther(sKey)
                     If rec.Nm <> recOther.Nm Then
-                        sNote = "Name differs: " & recOther.Nm
+                        sNote = CMainWordRes.Inst.NAME_DIFFERS(recOther.Nm)
                     ElseIf rec.GetType() IsNot recOther.GetType() OrElse rec.IsFolderNode <> recOther.IsFolderNode Then
-                        sNote = "Kind differs"
+                        sNote = CMainWordRes.Inst.KIND_DIFFERS
                     ElseIf TypeOf rec Is CBehavior _
                         AndAlso DirectCast(rec, CBehavior).Code <> DirectCast(recOther, CBehavior).Code Then
-                        sNote = "Code differs"
+                        sNote = CMainWordRes.Inst.CODE_DIFFERS
                     End If
                 End If
                 If sNote.Length > 0 Then
@@ -337,7 +337,7 @@ Namespace Models.Mdl
             Next
             For Each sKey As String In dicOther.Keys
                 If dicMe.ContainsKey(sKey) = False Then
-                    v_lstDiff.Add(dicOther(sKey), "Not in " & pPrjNm(Me))
+                    v_lstDiff.Add(dicOther(sKey), CMainWordRes.Inst.NOT_IN(pPrjNm(Me)))
                     iCnt += 1
                 End If
             Next
@@ -346,7 +346,7 @@ Namespace Models.Mdl
 
         Private Shared Function pPrjNm(ByVal v_ctl As CCtlr) As String
             If v_ctl.MyPrj Is Nothing Then
-                Return "the other model"
+                Return CMainWordRes.Inst.OTHER_MDL
             End If
             Return v_ctl.MyPrj.PrjNm
         End Function
