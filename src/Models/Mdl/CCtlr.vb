@@ -221,15 +221,11 @@ Namespace Models.Mdl
             If v_nd Is Nothing Then
                 Exit Sub
             End If
-            Dim sDirPath As String = GetRootDirPath(m_recBehaviorRoot)
             For Each nd As XmlNode In v_nd.Elm.ChildNodes
                 If TypeOf nd Is XmlElement AndAlso nd.Name <> "Behavior" Then
                     Dim rec As CNode = CNode.MakeRecByXml(DirectCast(nd, XmlElement), Me)
                     If rec IsNot Nothing Then
-                        m_recBehaviorRoot.ChildNodes.SetCopyNm(rec)
-                        m_recBehaviorRoot.AddChild(rec)
-                        rec.ResetContsPath(sDirPath)
-                        rec.ResetContsPathToChild(sDirPath)
+                        m_recBehaviorRoot.AddNewChild(rec)
                         rec.StoreToXmlFile()
                     End If
                 End If
@@ -260,13 +256,7 @@ Namespace Models.Mdl
                 Else
                     elmSub.AppendChild(recTarget.MakeXmlElm(doc))
                 End If
-                Dim oSettings As New XmlWriterSettings
-                oSettings.Indent = True
-                oSettings.NewLineHandling = NewLineHandling.Entitize
-                oSettings.Encoding = New System.Text.UTF8Encoding(False)
-                Using oWriter As XmlWriter = XmlWriter.Create(v_sPath, oSettings)
-                    doc.Save(oWriter)
-                End Using
+                CNode.SaveXmlDoc(doc, v_sPath)
                 Return True
             Catch ex As Exception
                 Return False

@@ -308,13 +308,20 @@ Namespace Models.Mdl
         ''' </summary>
         Public Function MakeCopyDataAndAddTo(ByVal v_recTarget As CNode) As CNode
             Dim recNew As CNode = MakeCopy(True)
-            v_recTarget.ChildNodes.SetCopyNm(recNew)
-            v_recTarget.AddChild(recNew)
-            Dim sDirPath As String = v_recTarget.pGetBaseDir()
-            recNew.ResetContsPath(sDirPath)
-            recNew.ResetContsPathToChild(sDirPath)
+            v_recTarget.AddNewChild(recNew)
             Return recNew
         End Function
+
+        ''' <summary>
+        ''' 新しいレコードを重ならない名前で子に追加し、その保存先をこのレコードのモデルフォルダの下にする.
+        ''' </summary>
+        Friend Sub AddNewChild(ByVal v_recNew As CNode)
+            ChildNodes.SetCopyNm(v_recNew)
+            AddChild(v_recNew)
+            Dim sDirPath As String = pGetBaseDir()
+            v_recNew.ResetContsPath(sDirPath)
+            v_recNew.ResetContsPathToChild(sDirPath)
+        End Sub
 
         ''' <summary>子孫を含めたコピー(親なし). v_bNewKey なら新しいKeyをつける.</summary>
         Friend Function MakeCopy(ByVal v_bNewKey As Boolean) As CNode
@@ -391,12 +398,17 @@ Namespace Models.Mdl
             doc.AppendChild(doc.CreateXmlDeclaration("1.0", "utf-8", Nothing))
             doc.AppendChild(MakeXmlElm(doc))
             Directory.CreateDirectory(Path.GetDirectoryName(v_sPath))
+            SaveXmlDoc(doc, v_sPath)
+        End Sub
+
+        ''' <summary>XML文書をインデントつき、BOMなしのUTF-8でファイル v_sPath に書く.</summary>
+        Friend Shared Sub SaveXmlDoc(ByVal v_doc As XmlDocument, ByVal v_sPath As String)
             Dim oSettings As New XmlWriterSettings
             oSettings.Indent = True
             oSettings.NewLineHandling = NewLineHandling.Entitize
             oSettings.Encoding = New UTF8Encoding(False)
             Using oWriter As XmlWriter = XmlWriter.Create(v_sPath, oSettings)
-                doc.Save(oWriter)
+                v_doc.Save(oWriter)
             End Using
         End Sub
 
