@@ -16,7 +16,7 @@ Namespace Models
         ''' プロジェクトファイル(*.gpj)を選ぶ。v_bOpen が True なら開く、False なら保存のダイアログ。
         ''' </summary>
         Public Shared Function InputPrjPath(ByVal v_bOpen As Boolean, ByVal v_sTitle As String, ByVal v_sDefPath As String) As String
-            Return pFileDlg(v_bOpen, v_sTitle, "Project file", MainDef.PRJ_FILE_EXT, v_sDefPath)
+            Return pFileDlg(v_bOpen, v_sTitle, CMainWordRes.Inst.PRJ_FILE, MainDef.PRJ_FILE_EXT, v_sDefPath)
         End Function
 
         ''' <summary>
@@ -49,7 +49,7 @@ Namespace Models
         ''' モデルのインポート/エクスポート用 XML ファイルを選ぶ。
         ''' </summary>
         Public Shared Function GetImpExpMdlFileByDlg(ByVal v_bOpen As Boolean, ByVal v_sTitle As String, ByVal v_sDefFileNm As String) As String
-            Return pFileDlg(v_bOpen, v_sTitle, "XML file", "xml", v_sDefFileNm)
+            Return pFileDlg(v_bOpen, v_sTitle, CMainWordRes.Inst.XML_FILE, "xml", v_sDefFileNm)
         End Function
 #End Region
 

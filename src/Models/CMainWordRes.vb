@@ -197,6 +197,12 @@ Namespace Models
             End Get
         End Property
 
+        Public ReadOnly Property XML_FILE() As String
+            Get
+                Return pGetRes("XML file", "XMLファイル")
+            End Get
+        End Property
+
         Public ReadOnly Property JAVA_LIKE() As String
             Get
                 Return pGetRes("Java-like language", "Java系の言語")

@@ -171,10 +171,16 @@ Namespace Models
 #End Region
 
 #Region "Event handle"
-        ' レコードの更新(ツリーでの名前の変更・置換)にタイトルと名前欄を合わせる
+        ' レコードの更新(ツリーでの名前の変更・置換)にタイトルと名前欄・説明欄を合わせる
         Private Sub m_recData_DtUpdate(ByVal v_recData As CNode) Handles m_recData.DtUpdate
             pSetFormTitle(v_recData.Nm)
             m_txtNm.Text = v_recData.Nm
+            m_txtDscn.Text = v_recData.Dscn
+        End Sub
+
+        ' 閉じたフォームはレコードを手放す(以後の更新を受けない)
+        Private Sub FBaseEditRec_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+            m_recData = Nothing
         End Sub
 #End Region
     End Class

@@ -118,7 +118,9 @@ Namespace Models
             Dim oCanceled As New Canceled(sText)
             RaiseEvent NodeEditAft(Me, TryCast(e.Node, CTreeViewNode), oCanceled)
             If oCanceled.Canceld Then
+                ' 取り消したときは同じノードのラベル編集を続ける
                 e.CancelEdit = True
+                e.Node.BeginEdit()
             End If
         End Sub
 

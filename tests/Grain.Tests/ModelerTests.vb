@@ -61,18 +61,32 @@ Public Class ModelerTests
         Dim sDir As String = TestEnv.Start()
         TestEnv.NewPrj(Path.Combine(sDir, "M"))
         TestEnv.AddRec(TestEnv.Root(), "Add Component", "A")
+        Dim ndOld As CModelerTreeNode = TestEnv.AddRec(TestEnv.Root(), "Add Node", "Old")
         TestEnv.ClickMenu(TestEnv.Root(), "Add Component")
         Dim nd As CModelerTreeNode = CType(TestEnv.Tree().trvTreeView.SelectedNode, CModelerTreeNode)
 
-        Assert.False(TestEnv.EndEdit(nd, "A"))
+        EndLabelEdit(nd, "A")
         Assert.Equal("Component", nd.Text)
-        Assert.Equal(1, TestEnv.Root().MdlInfo.ChildNodes.Count)
+        Assert.True(nd.IsEditing)
+        Assert.Equal(2, TestEnv.Root().MdlInfo.ChildNodes.Count)
         Assert.Equal({Beh("A.xml")}, Directory.GetFiles(Beh()))
 
         ' the label edit goes on: a free name adds the record
-        Assert.True(TestEnv.EndEdit(nd, "B"))
-        Assert.Equal(2, TestEnv.Root().MdlInfo.ChildNodes.Count)
+        EndLabelEdit(nd, "B")
+        Assert.Equal(3, TestEnv.Root().MdlInfo.ChildNodes.Count)
         Assert.True(File.Exists(Beh("B.xml")))
+
+        ' then a label edit of another folder is a plain rename
+        ndOld.BeginEdit()
+        EndLabelEdit(ndOld, "New")
+        Assert.Equal(3, TestEnv.Root().MdlInfo.ChildNodes.Count)
+        Assert.Equal({Beh("New")}, Directory.GetDirectories(Beh()))
+    End Sub
+
+    ''' <summary>Types the label into the tree's label editor and ends the edit as Enter does.</summary>
+    Private Shared Sub EndLabelEdit(ByVal v_nd As CModelerTreeNode, ByVal v_sLabel As String)
+        TestEnv.Tree().trvTreeView.Controls.OfType(Of TextBox)().Single().Text = v_sLabel
+        v_nd.EndEdit(False)
     End Sub
 
     <Fact>
@@ -223,6 +237,7 @@ Public Class ModelerTests
     Public Sub EditForm_ItsTitleFollowsARenameInTheTree()
         Dim sDir As String = TestEnv.Start()
         TestEnv.NewPrj(Path.Combine(sDir, "M"))
+        TestEnv.ShowMain()
         Dim ndComp As CModelerTreeNode = TestEnv.AddRec(TestEnv.Root(), "Add Component", "Comp")
         Dim frmComp As FBaseEditRec = ModelerUi.Opened(Of FBaseEditRec)(Sub() TestEnv.ClickMenu(ndComp, "Edit"))
 
@@ -230,6 +245,12 @@ Public Class ModelerTests
         Assert.Equal("Core", frmComp.Text)
         Assert.Equal("Core", CType(frmComp.Tag, TMainWinBtn).Title)
         Assert.Equal("Core", Ctl(Of TComTxtSngl)(frmComp, "m_txtNm").Text)
+        Assert.Equal("Core", Ctl(Of TComTxtSngl)(frmComp, "m_txtDscn").Text)
+
+        ' once closed, the window no longer follows its record
+        Call_(frmComp, "pCancel_Click", Nothing, EventArgs.Empty)
+        Assert.True(TestEnv.EndEdit(ndComp, "Wagon"))
+        Assert.True(File.Exists(Beh("Wagon.xml")))
     End Sub
 
     <Fact>

@@ -47,6 +47,17 @@ Friend Module TestEnv
         Return MainCtrl.CurPrj
     End Function
 
+    ''' <summary>
+    ''' Starts the program again with the same user folder as it runs: a new main window is shown, its Load
+    ''' reopens the last project, and child windows get handles, so closing one raises FormClosed.
+    ''' </summary>
+    Friend Sub ShowMain()
+        Main.CloseChildForm()
+        Main.Dispose()
+        Main = New FMain
+        Main.Show()
+    End Sub
+
     Friend Function Tree() As TModelerTreeView
         Return Ctl(Of TModelerTreeView)(MainCtrl.CurModeler, "trvBehavior")
     End Function

@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-''' <summary>Jobs 14, 15, 17 and 18 (options, project configuration, help, font boxes) and the hidden menus.</summary>
+''' <summary>Jobs 14 to 18 (options, project configuration, windows, help, font boxes) and the hidden menus.</summary>
 Public Class ToolTests
 
     Private Function AddComp(ByVal v_sNm As String, ByVal v_sBeh As String, ByVal v_sCode As String) As CModelerTreeNode
@@ -75,6 +75,22 @@ Public Class ToolTests
         cmbFont.SelectedItem = sOther
         Assert.Equal(sOther, txtCode.GetTextFont().Name)
         Assert.Equal(10.0F, txtCode.GetTextFont().Size)
+    End Sub
+
+    <Fact>
+    Public Sub WindowCloseAll_LeavesOnlyTheModelerAndItsTaskBarButton()
+        Dim sDir As String = TestEnv.Start()
+        TestEnv.NewPrj(Path.Combine(sDir, "Win"))
+        TestEnv.ShowMain()
+        Dim ndComp As CModelerTreeNode = TestEnv.AddRec(TestEnv.Root(), "Add Component", "Comp")
+        TestEnv.ClickMenu(ndComp, "Edit")
+        TestEnv.ClickMenu(ndComp, CComWordRes.Inst.CODE_VIEW)
+        Assert.Equal(3, TestEnv.Main.MdiChildren.Length)
+
+        Call_(TestEnv.Main, "mnuWinCloseAll_Click", Nothing, EventArgs.Empty)
+        Assert.Equal({CType(MainCtrl.CurModeler, Form)}, TestEnv.Main.MdiChildren)
+        Dim tspTaskBar As ToolStrip = Ctl(Of ToolStrip)(TestEnv.Main, "tspTaskBar")
+        Assert.Equal({MainCtrl.CurModeler.Tag}, tspTaskBar.Items.OfType(Of TMainWinBtn)().ToArray())
     End Sub
 
     <Fact>
