@@ -54,9 +54,8 @@ Public Class ToolTests
     <Fact>
     Public Sub FontBoxes_ChangeTheFontOfTheTextControlThatLastHadTheFocusWhichStillFillsItsWindow()
         Dim sDir As String = TestEnv.Start()
-        Call_(TestEnv.Main, "pInitWindow")   ' FMain's Load: it fills the font name list
         TestEnv.NewPrj(Path.Combine(sDir, "Font"))
-        TestEnv.Main.Show()
+        TestEnv.ShowMain()   ' FMain's Load (pInitWindow) fills the font name list
         TestEnv.ClickMenu(TestEnv.AddRec(TestEnv.Root(), "Add Component", "Comp"), CComWordRes.Inst.CODE_VIEW)
         Dim frmCode As FrmCodeView = TestEnv.Main.MdiChildren.OfType(Of FrmCodeView)().Single()
         Dim txtCode As TComTxtSngl = Ctl(Of TComTxtSngl)(frmCode, "m_txtCode")
