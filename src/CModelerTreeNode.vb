@@ -737,6 +737,7 @@ Public Class CModelerTreeNode
                 pMakeNodeBySource(sFile, v_sTargetDirPath, oFileIo)
             End If
         Next
+        Return True
     End Function
     ''' <summary>
     ''' ソースファイルからデータを作る.
@@ -787,5 +788,6 @@ Public Class CModelerTreeNode
                 oNewNode.pAddChildElm(oElm)
             End If
         Next
+        Return True
     End Function
 End Class

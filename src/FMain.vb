@@ -443,9 +443,7 @@ Public Class FMain
     '   備考　：　
     '******************************************************************************
     Private Sub mdiFile_Exit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuFileExitApp.Click
-        ' MainCtrl.TermApp runs here before FormClosing asks to store models. It runs again from
-        ' FormClosed if the close goes ahead.
-        pTermWindow()
+        ' MainCtrl.TermApp runs from FormClosed once the close goes ahead.
         Me.Close()
     End Sub
 

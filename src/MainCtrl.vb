@@ -243,18 +243,18 @@ Public Class MainCtrl
     ''' 現在のプロジェクトを開き直す（未保存の変更を破棄する）
     ''' </summary>
     Public Shared Sub CancelLocalMod()
+        Dim sPrjPath As String = ms_infCurPrj.PrjFilePath
         'プロジェクトを閉じる
         If ClosePrj() = False Then
             Return
         End If
 
-        With CMainCtrl.CurPrj
-
-            'モデルを再ロードする
-            If .StoreMdl = False Then
-                Return
-            End If
-        End With
+        'モデルを再ロードする
+        If LoadCurPrj(sPrjPath) = False Then
+            CMsgMgr.ViewErr(CMainMsgRes.FAILED_TO_READ_PRJ, "", "", "")
+            Return
+        End If
+        CMainCtrl.CurPrj = CurPrj
 
         '再表示
         ResetMdlMgrForm()
@@ -322,7 +322,11 @@ Public Class MainCtrl
         End If
 
         '最新のプロジェクトを再ロード（共有プロジェクトの情報がリロードされる）
-        LoadCurPrj(CMainCtrl.AppConfInfo.LastPrjPath)
+        If LoadCurPrj(CMainCtrl.AppConfInfo.LastPrjPath) = False Then
+            CMsgMgr.ViewErr(CMainMsgRes.FAILED_TO_READ_PRJ, "", "", "")
+            Exit Sub
+        End If
+        CMainCtrl.CurPrj = CurPrj
 
         '再表示
         ResetMdlMgrForm()
@@ -348,7 +352,7 @@ Public Class MainCtrl
         'フォームを閉じる
         CMainCtrl.ClosePfLinkForm()
 
-        ImportMdl(sPath, True)
+        Return ImportMdl(sPath, True)
     End Function
 
     '===============================================================================
@@ -496,6 +500,7 @@ Public Class MainCtrl
         End With
 
         PrjOpenedOprt()
+        Return True
     End Function
 
     '==============================================================================
@@ -669,13 +674,13 @@ Public Class MainCtrl
             Return True
         End If
 
-        '多言語管理中のプロジェクト一覧からも削除（ユーザー画面上で忘れ去られていることもあるので）
-        MultiPrjChkAndRemove(ms_infCurPrj.PrjFilePath)
-
         ' False only when the user cancels the save prompt. The project then remains current.
         If ReqMdlStore() = False Then
             Return False
         End If
+
+        '多言語管理中のプロジェクト一覧からも削除（ユーザー画面上で忘れ去られていることもあるので）
+        MultiPrjChkAndRemove(ms_infCurPrj.PrjFilePath)
 
         '現モデルの変更状態をクリア
         '（ウィンドウ破棄時に不要なイベントが投げられるのを防ぐため）
@@ -756,6 +761,7 @@ Public Class MainCtrl
 
         ' The mode is switched on only after the current project closes; a cancel leaves it off.
         ms_bMultiLangMode = True
+        Return True
     End Function
 
     '==============================================================================
@@ -839,6 +845,7 @@ Public Class MainCtrl
 
         '画面表示の更新
         ms_frmAppMain.UpdateSharedPrjMenu(ms_infCurPrj)
+        Return True
     End Function
 
     ' ローカルプロジェクト内のモデルの変更内容を共有プロジェクトに未コミット状態でコピーする
@@ -1084,9 +1091,10 @@ Public Class MainCtrl
         CMainCtrl.ClearMdlInfoListForm()
         SetStatusMsg(CMainMsgRes.GEN_SRC)
 
+        Dim bGenRes As Boolean = CurPrj.CodeGen()
         SetStatusMsg("")
 
-        If CurPrj.CodeGen() = False Then
+        If bGenRes = False Then
             CMsgMgr.ViewErr(CMainMsgRes.GEN_SRC_FAIL, "", "", "")
             Return False
         Else

@@ -131,7 +131,7 @@ Public Class PrjInfo
 
     Public Overrides Function StorePrjAndMdl() As Boolean
         '親処理呼出
-        Call MyBase.StorePrjAndMdl()
+        Dim bRes As Boolean = MyBase.StorePrjAndMdl()
 
         'モデラーフォームが表示されている場合、タイトル更新
         If MdlMgrFormIsDisplayed Then
@@ -139,7 +139,7 @@ Public Class PrjInfo
             MdlMgrForm.UpdateTitle()
         End If
 
-        Return True
+        Return bRes
     End Function
 
     '********************************************************************************

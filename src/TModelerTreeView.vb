@@ -105,8 +105,8 @@ Partial Public Class TModelerTreeView
         ' データとコントロールを保存
         m_infPrjConf = v_infPrjConf
 
-        ' Paired with ResumeLayout below, so the whole tree is built without a layout pass per
-        ' node.
+        ' Paired with ResumeLayout in the Finally below, so the whole tree is built without a
+        ' layout pass per node.
         trvTreeView.SuspendLayout()
 
         ' イメージリストを設定
@@ -134,10 +134,10 @@ Partial Public Class TModelerTreeView
             ' ツリービューを初期化
             pInitTree(v_oMdlCtrl)
         Catch ex As Exception
-            Throw New Exception(ex.Message)
+            Throw
+        Finally
+            trvTreeView.ResumeLayout()
         End Try
-
-        trvTreeView.ResumeLayout()
 
         Return bIniTreeRes
     End Function
@@ -621,7 +621,7 @@ Partial Public Class TModelerTreeView
     ''' <summary>
     ''' v_oTag carries the other project and is passed first; this project is passed second.
     ''' </summary>
-    Private Sub m_mnuMenu_MenuClick_MultiPrj(ByVal v_eMenuItem As CModelerFolderMnu.EMenu, ByVal v_oTag As Object) Handles m_mnuNodeMenu.MenuClick
+    Private Sub m_mnuMenu_MenuClick_MultiPrj(ByVal v_eMenuItem As CModelerFolderMnu.EMenu, ByVal v_oTag As Object)
         ' True only for the NO_CODE variants, and passed on to the diff.
         Dim laChk As Boolean = False
         Select Case v_eMenuItem

@@ -80,6 +80,10 @@ Public Class SourceTests
         Assert.Equal({Path.Combine(sBeh, "Lib", "A.xml"), Path.Combine(sBeh, "Lib", "Sub", "B.xml")},
                      Directory.GetFiles(sBeh, "*", SearchOption.AllDirectories).OrderBy(Function(s) s.Length).ToArray())
         Assert.Contains("void b() { }", CodeView(ModelerUi.Child(ModelerUi.Child(ndLib, "Sub"), "B")))
+
+        ' the import reports its success
+        Dim ndOther As CModelerTreeNode = TestEnv.AddRec(TestEnv.Root(), "Add Node", "Other")
+        Assert.True(ndOther.ImportSourceDir(sBeh, infPrj.EncodingId))
     End Sub
 
     <Fact>

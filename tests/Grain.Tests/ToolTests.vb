@@ -124,7 +124,8 @@ Public Class ToolTests
         Dim infTo As PrjInfo = TestEnv.NewPrj(Path.Combine(sDir, "To"))
         TestEnv.AddRec(TestEnv.Root(), "Add Component", "Comp")
         infTo.MdlCtrl.ResetMdlChanged()
-        Assert.True(MainCtrl.ImportMdl(sExport, False))
+        TestEnv.DlgPath = sExport
+        Assert.True(MainCtrl.ImportMdl())
 
         ' the name is taken, so the imported record becomes Comp1, stored with its behaviour
         Dim recNew As CNode = CType(infTo.MdlCtrl.BehaviorRoot.ChildNodes.GetElm(1), CNode)
@@ -176,6 +177,27 @@ Public Class ToolTests
     End Sub
 
     <Fact>
+    Public Sub MultiProject_StartAndOpenSucceedAndACancelledCloseKeepsTheProjectLoaded()
+        Dim sDir As String = TestEnv.Start()
+        Dim infJp As PrjInfo = TestEnv.NewPrj(Path.Combine(sDir, "Jp"))
+        Assert.True(MainCtrl.MultiPrjStart())
+        TestEnv.DlgPath = infJp.PrjFilePath
+        Assert.True(MainCtrl.OpenMultiPrj(CComResBase.ELang.JP))
+        Assert.Equal(1, MainCtrl.MultiPrjList.Count)
+
+        MainCtrl.CurPrj.MdlCtrl.SetMdlChanged()
+        TestEnv.Answer = CMsgMgr.EKindYesNoCan.Cancel
+        Assert.False(MainCtrl.ClosePrj())
+        Assert.Equal(1, MainCtrl.MultiPrjList.Count)
+        Assert.True(MainCtrl.CurPrj.MdlMgrFormIsDisplayed)
+
+        TestEnv.Answer = CMsgMgr.EKindYesNoCan.No
+        Assert.True(MainCtrl.ClosePrj())
+        Assert.Equal(0, MainCtrl.MultiPrjList.Count)
+        MainCtrl.MultiPrjEnd()
+    End Sub
+
+    <Fact>
     Public Sub SharedProject_StorePrjAndMdlWritesAProjectThatLoadsBack()
         Dim sDir As String = TestEnv.Start()
         Dim infPrj As PrjInfo = TestEnv.NewPrj(Path.Combine(sDir, "Local"))
@@ -192,6 +214,67 @@ Public Class ToolTests
         Dim recComp As CNode = CType(infRead.MdlCtrl.BehaviorRoot.ChildNodes.GetElm(0), CNode)
         Assert.Equal("Comp", recComp.Nm)
         Assert.Equal("run();", CType(recComp.ChildNodes.GetElm(0), CBehavior).Code)
+
+        ' a shared copy that cannot be written is reported
+        Dim sFile As String = Path.Combine(sDir, "file")
+        File.WriteAllText(sFile, "")
+        infPrj.IsSharedPrj = True
+        infPrj.SharedPrjPath = Path.Combine(sFile, "Shared.gpj")
+        Assert.False(infPrj.StorePrjAndMdl())
+    End Sub
+
+    <Fact>
+    Public Sub SharedProject_ChangeToSharedReportsSuccess()
+        Dim sDir As String = TestEnv.Start()
+        TestEnv.NewPrj(Path.Combine(sDir, "Local"))
+        TestEnv.DlgPath = Path.Combine(sDir, "Shared")
+        ' answers the modal local editor ID dialog once it is shown
+        Dim hIdle As EventHandler = Sub(s, e)
+                                        For Each frm As FLocalIdInput In Application.OpenForms.OfType(Of FLocalIdInput)().ToList()
+                                            Ctl(Of TComTxtSngl)(frm, "m_txtId").Text = "me"
+                                            frm.pOkOprt()
+                                        Next
+                                    End Sub
+        AddHandler Application.Idle, hIdle
+        Try
+            Assert.True(MainCtrl.ChangeToSharedPrj())
+        Finally
+            RemoveHandler Application.Idle, hIdle
+        End Try
+        Assert.True(MainCtrl.CurPrj.IsSharedPrj)
+    End Sub
+
+    <Fact>
+    Public Sub SharedProject_CancelLocalModAndGetLatestReloadTheProjectOrReportAFailure()
+        Dim sDir As String = TestEnv.Start()
+        Dim infPrj As PrjInfo = TestEnv.NewPrj(Path.Combine(sDir, "Local"))
+        Dim ndComp As CModelerTreeNode = AddComp("Comp", "Run", "run();")
+        MainCtrl.SavePrj()
+        Dim mnuSave As MenuItem = Ctl(Of MenuItem)(TestEnv.Main, "mnuFileSave")
+
+        ' a change that is discarded: the project is read again from disk
+        CType(ndComp.Nodes(0), CModelerTreeNode).MdlInfo.Nm = "Walk"
+        infPrj.MdlCtrl.SetMdlChanged()
+        TestEnv.Answer = CMsgMgr.EKindYesNoCan.No
+        MainCtrl.CancelLocalMod()
+        Assert.NotNull(MainCtrl.CurPrj)
+        Assert.Same(MainCtrl.CurPrj, CMainCtrl.CurPrj)
+        Dim recComp As CNode = CType(MainCtrl.CurPrj.MdlCtrl.BehaviorRoot.ChildNodes.GetElm(0), CNode)
+        Assert.Equal("Run", CType(recComp.ChildNodes.GetElm(0), CNode).Nm)
+        Assert.Equal("Run", TestEnv.Root().Nodes(0).Nodes(0).Text)
+        Assert.True(mnuSave.Enabled)
+
+        MainCtrl.GetLatestInfoFromSharedPrj()
+        Assert.Same(MainCtrl.CurPrj, CMainCtrl.CurPrj)
+        Assert.Equal("Comp", TestEnv.Root().Nodes(0).Text)
+
+        ' a project that can no longer be read is reported and leaves the project menus off
+        File.WriteAllText(infPrj.PrjFilePath, "not xml")
+        TestEnv.Msgs.Clear()
+        MainCtrl.GetLatestInfoFromSharedPrj()
+        Assert.Equal(CMainMsgRes.FAILED_TO_READ_PRJ, TestEnv.Msgs.Single())
+        Assert.Null(MainCtrl.CurPrj)
+        Assert.False(mnuSave.Enabled)
     End Sub
 
     <Fact>
