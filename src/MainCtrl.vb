@@ -254,7 +254,6 @@ Public Class MainCtrl
             CMsgMgr.ViewErr(CMainMsgRes.FAILED_TO_READ_PRJ, "", "", "")
             Return
         End If
-        CMainCtrl.CurPrj = CurPrj
 
         '再表示
         ResetMdlMgrForm()
@@ -326,7 +325,6 @@ Public Class MainCtrl
             CMsgMgr.ViewErr(CMainMsgRes.FAILED_TO_READ_PRJ, "", "", "")
             Exit Sub
         End If
-        CMainCtrl.CurPrj = CurPrj
 
         '再表示
         ResetMdlMgrForm()
@@ -541,9 +539,6 @@ Public Class MainCtrl
         PrjOpenedOprt()
         ClearStatusMsg()
 
-        '現在開いているプロジェクトを設定する
-        CMainCtrl.CurPrj = CurPrj
-
         ' Old-model conversion is skipped while the main form is still loading, which covers
         ' opening at startup.
         If CMainCtrl.MainFrm.Loaded() = True Then
@@ -621,6 +616,9 @@ Public Class MainCtrl
         End With
 
         ms_frmAppMain.UpdateSharedPrjMenu(ms_infCurPrj)
+
+        '現在開いているプロジェクトを設定する
+        CMainCtrl.CurPrj = ms_infCurPrj
 
         Return True
     End Function
