@@ -108,7 +108,7 @@ Public Class MainCtrl
         End If
 
         '指定がGPJファイル１つであった旧仕様への対応
-        If sParams.Length = 2 AndAlso sParams(1).ToLower.EndsWith("gpj") = True AndAlso sParams(1).StartsWith("-") = False Then
+        If sParams.Length = 2 AndAlso sParams(1).ToLower.EndsWith(MainDef.PRJ_FILE_EXT) = True AndAlso sParams(1).StartsWith("-") = False Then
             Return sParams(1)
         End If
 
@@ -1005,20 +1005,19 @@ Public Class MainCtrl
     '概要        :新規プロジェクトパスのチェック
     '===============================================================================
     Private Shared Function pNewPrjPathChk(ByVal v_sDirPath As String) As Boolean
-        Dim izFile As CFileIo
+        Dim oFileIo As CFileIo
 
-        izFile = CFileIo.Inst
+        oFileIo = CFileIo.Inst
         ' A folder that does not exist yet is accepted. An existing folder is rejected if it holds
         ' any file with the project extension.
-        If izFile.DirExists(v_sDirPath) = False Then
+        If oFileIo.DirExists(v_sDirPath) = False Then
             Return True
         End If
 
-        If izFile.FileExists(v_sDirPath, "*." & CPrjInfo.PRJ_FILE_EXT) = True Then
+        If oFileIo.FileExists(v_sDirPath, "*." & CPrjInfo.PRJ_FILE_EXT) = True Then
             Return False
         End If
 
-        izFile = Nothing
         Return True
     End Function
 
@@ -1097,14 +1096,10 @@ Public Class MainCtrl
             Return False
         Else
             If v_bFinishMsg = True Then
-                Dim bFolder As Boolean = False
                 ' The current DispOutFolder setting is passed to ViewMsg as its default. The value
                 ' ViewMsg returns becomes the new setting.
-                If CMainCtrl.AppConfInfo.DispOutFolder = True Then
-                    bFolder = True
-                End If
                 CMainCtrl.AppConfInfo.DispOutFolder = CMainCtrl.ViewMsg(CMainMsgRes.GEN_SRC_SUCCESS, _
-                                                                        CurPrj.GenDirPathAbs, bFolder, True, False)
+                                                                        CurPrj.GenDirPathAbs, CMainCtrl.AppConfInfo.DispOutFolder, True, False)
             End If
         End If
 

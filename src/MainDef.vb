@@ -6,13 +6,13 @@ Public Class MainDef
     ''' </summary>
     Public Shared ReadOnly Property AP_FULL_TITLE() As String
         Get
-            Return "Grain " & AP_VERSION_FULL
+            Return TOOL_NAME & " " & AP_VERSION_FULL
         End Get
     End Property
 
     Public Shared ReadOnly Property AP_TITLE() As String
         Get
-            Return "Grain " & AP_VERSION & " " & AP_EDITION
+            Return TOOL_NAME & " " & AP_VERSION & " " & AP_EDITION
         End Get
     End Property
 
