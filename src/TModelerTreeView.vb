@@ -127,19 +127,16 @@ Partial Public Class TModelerTreeView
         UpdateRootNm()
         trvTreeView.Nodes.Add(m_tndRootNode)
 
-        Dim bIniTreeRes As Boolean = True
         ' pInitTree runs after the root is in the control, because overrides hang their children
         ' under m_tndRootNode.
         Try
             ' ツリービューを初期化
             pInitTree(v_oMdlCtrl)
-        Catch ex As Exception
-            Throw
         Finally
             trvTreeView.ResumeLayout()
         End Try
 
-        Return bIniTreeRes
+        Return True
     End Function
 
     ''' <summary>
@@ -254,7 +251,7 @@ Partial Public Class TModelerTreeView
     Protected Overridable Function pMakeDtTree(ByVal v_recData As CNode, _
                                            ByVal v_oParentNode As CModelerTreeNode) As CModelerTreeNode
         ' 要素の場合
-        Return CType(v_oParentNode.AddRecNode(v_recData), CModelerTreeNode)
+        Return v_oParentNode.AddRecNode(v_recData)
 
     End Function
 
@@ -266,7 +263,7 @@ Partial Public Class TModelerTreeView
 #Region " ノードアクション処理"
 
 #Region "ReturnClick"
-    Private Sub TMainMdlMgrTreeView_EnterClick(ByVal v_trvTreeView As TComTreeView, ByVal v_oNode As CTreeViewNode) Handles Me.EnterClick
+    Private Sub TModelerTreeView_EnterClick(ByVal v_trvTreeView As TComTreeView, ByVal v_oNode As CTreeViewNode) Handles Me.EnterClick
         ' Enter acts like a double click. CType of Nothing gives Nothing, hence the check below.
         m_tndCurNode = CType(v_oNode, CModelerTreeNode)
 
@@ -278,21 +275,21 @@ Partial Public Class TModelerTreeView
     End Sub
 #End Region
 
-    Private Sub TMainMdlMgrTreeView_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus
+    Private Sub TModelerTreeView_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.GotFocus
         If IsNothing(trvTreeView.SelectedNode) = False Then
             trvTreeView.SelectedNode = trvTreeView.SelectedNode
         End If
     End Sub
 
 #Region "EditAft"
-    Private Sub TMainMdlMgrTreeView_NodeEditAft(ByVal v_trvTreeView As TComTreeView, ByVal v_oNode As CTreeViewNode, ByVal v_oCanceled As Canceled) Handles Me.NodeEditAft
+    Private Sub TModelerTreeView_NodeEditAft(ByVal v_trvTreeView As TComTreeView, ByVal v_oNode As CTreeViewNode, ByVal v_oCanceled As Canceled) Handles Me.NodeEditAft
 
         m_tndCurNode = CType(v_oNode, CModelerTreeNode)
 
         Dim recData As CNode = m_tndCurNode.MdlInfo
 
         ' The name before the edit, captured so a rejected name can be put back on the label.
-        Dim sOldNm As String = CType(recData, CBaseElm).Nm
+        Dim sOldNm As String = recData.Nm
 
         ' 新規追加中の場合ノードが変更されれば追加を行う
         If m_eAddMode <> EAddMode.NO_ADD Then
@@ -375,7 +372,6 @@ Partial Public Class TModelerTreeView
                     recData.StoreToXmlFile()
 
                 Case EAddMode.ADD_FIELD
-                    Dim sDirFieldPath As String = m_infPrjConf.MdlDirPathField
 
             End Select
 
@@ -387,7 +383,7 @@ Partial Public Class TModelerTreeView
 
 
 #Region "EditBef"
-    Private Sub TMainMdlMgrTreeView_NodeEditBef(ByVal v_trvTreeView As TComTreeView, ByVal v_oNode As CTreeViewNode, ByVal v_oCanceled As Canceled) Handles Me.NodeEditBef
+    Private Sub TModelerTreeView_NodeEditBef(ByVal v_trvTreeView As TComTreeView, ByVal v_oNode As CTreeViewNode, ByVal v_oCanceled As Canceled) Handles Me.NodeEditBef
 
         m_tndCurNode = CType(v_oNode, CModelerTreeNode)
 
@@ -399,7 +395,7 @@ Partial Public Class TModelerTreeView
 #End Region
 
 #Region "RightClick"
-    Private Sub TMainMdlMgrTreeView_NodeRightClick(ByVal v_trvTreeView As TComTreeView, ByVal v_oNode As CTreeViewNode, ByVal v_iX As Integer, ByVal v_iY As Integer) Handles Me.NodeRightClick
+    Private Sub TModelerTreeView_NodeRightClick(ByVal v_trvTreeView As TComTreeView, ByVal v_oNode As CTreeViewNode, ByVal v_iX As Integer, ByVal v_iY As Integer) Handles Me.NodeRightClick
 
         m_tndCurNode = CType(v_oNode, CModelerTreeNode)
 
@@ -623,35 +619,35 @@ Partial Public Class TModelerTreeView
     ''' </summary>
     Private Sub m_mnuMenu_MenuClick_MultiPrj(ByVal v_eMenuItem As CModelerFolderMnu.EMenu, ByVal v_oTag As Object)
         ' True only for the NO_CODE variants, and passed on to the diff.
-        Dim laChk As Boolean = False
+        Dim bNoCodeChk As Boolean = False
         Select Case v_eMenuItem
 
             Case CModelerFolderMnu.EMenu.MDL_SYNCHRO
                 ' 管理モデルをすべて同期する
-                MainCtrl.SynchronusModel(DirectCast(v_oTag, PrjInfo), CType(CObj(Me.m_infPrjConf), PrjInfo))
+                MainCtrl.SynchronusModel(DirectCast(v_oTag, PrjInfo), DirectCast(Me.m_infPrjConf, PrjInfo))
 
             Case CModelerFolderMnu.EMenu.MDL_SYNCHRO_ELM
                 ' 管理モデルをすべて同期する
-                MainCtrl.CopyThroughPrj(DirectCast(v_oTag, PrjInfo), CType(CObj(Me.m_infPrjConf), PrjInfo), m_tndCurNode.MdlInfo)
+                MainCtrl.CopyThroughPrj(DirectCast(v_oTag, PrjInfo), DirectCast(Me.m_infPrjConf, PrjInfo), m_tndCurNode.MdlInfo)
 
             Case CModelerFolderMnu.EMenu.MDL_DIFF_NO_CODE, _
             CModelerFolderMnu.EMenu.MDL_DIFF ' This process is very time comsuming.
                 If v_eMenuItem = CModelerFolderMnu.EMenu.MDL_DIFF_NO_CODE Then
-                    laChk = True
+                    bNoCodeChk = True
                 End If
 
                 ' Multi-Lang Process
-                MainCtrl.ChkModelDiffForMultiLang(DirectCast(v_oTag, CPrjInfo), Me.m_infPrjConf, laChk)
+                MainCtrl.ChkModelDiffForMultiLang(DirectCast(v_oTag, CPrjInfo), Me.m_infPrjConf, bNoCodeChk)
 
             Case CModelerFolderMnu.EMenu.MDL_DIFF_ELM_NO_CODE, _
             CModelerFolderMnu.EMenu.MDL_DIFF_ELM ' This process is very time comsuming.
                 If v_eMenuItem = CModelerFolderMnu.EMenu.MDL_DIFF_ELM_NO_CODE Then
-                    laChk = True
+                    bNoCodeChk = True
                 End If
 
                 ' Multi-Lang Process
                 MainCtrl.ChkModelDiffForMultiLang(DirectCast(v_oTag, CPrjInfo), Me.m_infPrjConf, _
-                 m_tndCurNode.MdlInfo, laChk)
+                 m_tndCurNode.MdlInfo, bNoCodeChk)
 
         End Select
     End Sub
@@ -671,12 +667,12 @@ Partial Public Class TModelerTreeView
         ' Nothing.
         Select Case v_eAddMode
             Case EAddMode.ADD_NODE
-                recData = CType(CNode.GetNewRec(), CNode)
+                recData = CNode.GetNewRec()
                 recData.InitOprt()
                 recData.IsFolderNode = True
                 recData.Nm = "Node"
             Case EAddMode.ADD_COMPONENT
-                recData = CType(CComponent.GetNewRec(), CNode)
+                recData = CComponent.GetNewRec()
                 recData.InitOprt()
                 recData.Nm = "Component"
                 ' In Java-like projects a new component is created as a class.
@@ -685,7 +681,7 @@ Partial Public Class TModelerTreeView
                 End If
 
             Case EAddMode.ADD_BEHAVIOR
-                recData = CType(CBehavior.GetNewRec(), CNode)
+                recData = CBehavior.GetNewRec()
                 recData.InitOprt()
 
                 recData.Nm = "Behavior"
@@ -714,14 +710,12 @@ Partial Public Class TModelerTreeView
 
 
 #Region "Copy Delete Key"
-    Private Sub TMainMdlMgrTreeView_KeyCtrlC(ByVal v_trvTreeView As TComTreeView, ByVal v_oNode As CTreeViewNode) Handles Me.KeyCtrlC
-        Dim treeNode As CModelerTreeNode = CType(v_oNode, CModelerTreeNode)
-
+    Private Sub TModelerTreeView_KeyCtrlC(ByVal v_trvTreeView As TComTreeView, ByVal v_oNode As CTreeViewNode) Handles Me.KeyCtrlC
 
     End Sub
 #End Region
 
-    Private Sub TMainMdlMgrTreeView_NodeDoubleClick(ByVal v_trvTreeView As TComTreeView, ByVal v_oNode As CTreeViewNode, ByVal v_iX As Integer, ByVal v_iY As Integer) Handles Me.NodeDoubleClick
+    Private Sub TModelerTreeView_NodeDoubleClick(ByVal v_trvTreeView As TComTreeView, ByVal v_oNode As CTreeViewNode, ByVal v_iX As Integer, ByVal v_iY As Integer) Handles Me.NodeDoubleClick
         m_tndCurNode = CType(v_oNode, CModelerTreeNode)
 
         'ダブルクリック操作

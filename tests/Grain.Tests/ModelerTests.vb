@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-''' <summary>Job 10: the Modeler tree, each menu entry as FModeler joins it, and how the model is stored.</summary>
+''' <summary>The Modeler tree, each menu entry as FModeler joins it, and how the model is stored.</summary>
 Public Class ModelerTests
 
     Private Shared Function Beh(ParamArray v_sPart() As String) As String
@@ -218,7 +218,7 @@ Public Class ModelerTests
 
         Dim trv As TModelerTreeView = TestEnv.Tree()
         Dim frmComp As FBaseEditRec = ModelerUi.Opened(Of FBaseEditRec)(
-            Sub() Call_(trv, "TMainMdlMgrTreeView_NodeDoubleClick", trv, ndComp, 0, 0))
+            Sub() Call_(trv, "TModelerTreeView_NodeDoubleClick", trv, ndComp, 0, 0))
         Assert.Equal("Comp", frmComp.Text)
         Assert.IsType(Of TMainWinBtn)(frmComp.Tag)
         Dim frmRun As FBaseEditRec = ModelerUi.Opened(Of FBaseEditRec)(Sub() TestEnv.ClickMenu(ndRun, "Edit"))
@@ -304,7 +304,7 @@ Friend Module ModelerUi
     ''' <summary>The entries of the node's right-click menu, as the Modeler builds it.</summary>
     Friend Function Items(ByVal v_nd As CModelerTreeNode) As ToolStripItemCollection
         Dim trv As TModelerTreeView = TestEnv.Tree()
-        Call_(trv, "TMainMdlMgrTreeView_NodeRightClick", trv, v_nd, 0, 0)
+        Call_(trv, "TModelerTreeView_NodeRightClick", trv, v_nd, 0, 0)
         Dim oMnu As Object = Field(trv, If(v_nd.MdlInfo.IsFolderNode, "m_mnuNodeMenu", "m_mnuElmMenu"))
         Dim cms As ContextMenuStrip = CType(Field(oMnu, "m_cmsMenu"), ContextMenuStrip)
         cms.Close()

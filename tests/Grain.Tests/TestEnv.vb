@@ -65,7 +65,7 @@ Friend Module TestEnv
     ''' <summary>Right-clicks the node and clicks the menu entry with the text, as the Modeler does.</summary>
     Friend Sub ClickMenu(ByVal v_ndNode As CModelerTreeNode, ByVal v_sText As String)
         Dim trv As TModelerTreeView = Tree()
-        Call_(trv, "TMainMdlMgrTreeView_NodeRightClick", trv, v_ndNode, 0, 0)
+        Call_(trv, "TModelerTreeView_NodeRightClick", trv, v_ndNode, 0, 0)
         Dim sField As String = If(v_ndNode.MdlInfo.IsFolderNode, "m_mnuNodeMenu", "m_mnuElmMenu")
         Dim oMnu As Object = Field(trv, sField)
         Dim cms As ContextMenuStrip = CType(Field(oMnu, "m_cmsMenu"), ContextMenuStrip)
@@ -83,7 +83,7 @@ Friend Module TestEnv
     ''' <summary>Ends the label edit that an add or a rename started, with the new label (Nothing = unchanged).</summary>
     Friend Function EndEdit(ByVal v_ndNode As CModelerTreeNode, ByVal v_sLabel As String) As Boolean
         Dim oCan As New Canceled(If(v_sLabel, v_ndNode.Text))
-        Call_(Tree(), "TMainMdlMgrTreeView_NodeEditAft", Tree(), v_ndNode, oCan)
+        Call_(Tree(), "TModelerTreeView_NodeEditAft", Tree(), v_ndNode, oCan)
         Return Not oCan.Canceld
     End Function
 
