@@ -204,7 +204,7 @@ Public Class CModelerTreeNode
     Public Sub PasteMdl()
         ' The copy-info element is expected to be a CNode. The copy is added under this node's
         ' data, shown with its subtree, and then saved to XML.
-        Dim oElm As CNode = CType(CMainCtrl.MdlCopyInfo.GetElm, CNode)
+        Dim oElm As CNode = CMainCtrl.MdlCopyInfo.GetElm
         oElm = oElm.MakeCopyDataAndAddTo(MdlInfo)
         AddRecNode(oElm, oElm.Nm).pAddChildElm(oElm)
         oElm.StoreToXmlFile()
@@ -483,8 +483,8 @@ Public Class CModelerTreeNode
     ''' <returns></returns>
     Public Function AddRecNode(ByVal v_recData As CNode _
         , ByVal v_sTitle As String) As CModelerTreeNode
-        Dim clsNode As CModelerTreeNode = pAddNewNode()
-        With clsNode
+        Dim oNewNode As CModelerTreeNode = pAddNewNode()
+        With oNewNode
             ' The fixed title is stored before pInit. HasMdlTitle is then set True, so later
             ' refreshes show Nm + SharedStat, and m_sFixedTitle is used again only if HasMdlTitle
             ' is cleared.
@@ -497,7 +497,7 @@ Public Class CModelerTreeNode
             AddHandler .MdlInfo.DtUpdate, AddressOf .pRecUpdate
             AddHandler .MdlInfo.ElmRemove, AddressOf .pRecRemove
         End With
-        Return clsNode
+        Return oNewNode
     End Function
     ''' <summary>
     ''' データの子ノードを追加する.
@@ -508,8 +508,8 @@ Public Class CModelerTreeNode
     Public Function AddRecNode(ByVal v_recData As CNode) As CModelerTreeNode
         ' No child nodes are added and no permission flags are set, so the node keeps its defaults
         ' (not deletable, cannot create new, not exportable).
-        Dim clsNode As CModelerTreeNode = pAddNewNode()
-        With clsNode
+        Dim oNewNode As CModelerTreeNode = pAddNewNode()
+        With oNewNode
             .pInit(v_recData _
                 , v_recData.Nm + v_recData.SharedStat _
                 , ENodeKind.MDL_DATA _
@@ -518,15 +518,15 @@ Public Class CModelerTreeNode
             AddHandler .MdlInfo.DtUpdate, AddressOf .pRecUpdate
             AddHandler .MdlInfo.ElmRemove, AddressOf .pRecRemove
         End With
-        Return clsNode
+        Return oNewNode
     End Function
     ''' <summary>
     ''' 情報ノードを追加する.
     ''' </summary>
     Public Function AddInfoNode(ByVal v_sTitle As String, ByVal v_sImgKey As String) As CModelerTreeNode
-        Dim mNodeZero As CModelerTreeNode = pAddNewNode()
-        mNodeZero.pInit(Nothing, v_sTitle, ENodeKind.INFO, v_sImgKey)
-        Return mNodeZero
+        Dim oNewNode As CModelerTreeNode = pAddNewNode()
+        oNewNode.pInit(Nothing, v_sTitle, ENodeKind.INFO, v_sImgKey)
+        Return oNewNode
     End Function
     ''' <summary>
     ''' Nodes can be created only through CreateRootNode and the Add methods, so every node goes
@@ -586,7 +586,7 @@ Public Class CModelerTreeNode
             oNode.MdlTitleUpdate()
         Next
     End Sub
-    ''' <summary>メンバvariable.</summary>
+    ''' <summary>このノードが属するツリービュー.</summary>
     Private m_oTreeView As TModelerTreeView = Nothing
     ''' <summary>
     ''' ノードの追加.
@@ -594,13 +594,13 @@ Public Class CModelerTreeNode
     ''' <returns>追加したノードを返す.</returns>
     ''' <remarks></remarks>
     Private Function pAddNewNode() As CModelerTreeNode
-        Dim mNode As New CModelerTreeNode
+        Dim oNewNode As New CModelerTreeNode
         ' A child takes the tree view its parent has at creation time. Nodes created before
         ' SetTreeView keep Nothing and refresh themselves through pNodeUpdate instead of through
         ' the view.
-        mNode.m_oTreeView = Me.m_oTreeView
-        Me.Nodes.Add(mNode)
-        Return mNode
+        oNewNode.m_oTreeView = Me.m_oTreeView
+        Me.Nodes.Add(oNewNode)
+        Return oNewNode
     End Function
     ''' <summary>
     ''' ノード更新通知受信.
@@ -751,7 +751,7 @@ Public Class CModelerTreeNode
             , ByVal oFileIo As CFileIo) As CNode
         Dim sTitle As String = oFileIo.GetFileNmWithoutExt(sFile)
         Dim sConts As String = oFileIo.ReadFileConts(sFile)
-        Dim oElm As CComponent = CType(CComponent.GetNewRec, CComponent)
+        Dim oElm As CComponent = CComponent.GetNewRec
         oElm.InitOprt()
         oElm.IsFolderNode = False
         oElm.Nm = sTitle
