@@ -46,7 +46,7 @@ Public Class CModelerFolderMnu
     'Event
     '**********************************************************************************
     'EVENT
-    Shadows Event MenuClick(ByVal v_sMenuItem As EMenu, ByVal v_oTag As Object)
+    Shadows Event MenuClick(ByVal v_eMenuItem As EMenu, ByVal v_oTag As Object)
 
     '**********************************************************************************
     'Variable
@@ -152,29 +152,26 @@ Public Class CModelerFolderMnu
     End Sub
 
     Private Sub pAddOtherPrj(ByVal v_sParentKey As String, ByVal v_sSubKey As String)
-        Dim lsAddPrj As CList
+        Dim lstPrj As CList
 
-        lsAddPrj = MainCtrl.MultiPrjList
+        lstPrj = MainCtrl.MultiPrjList
         ' The list index is appended to the sub key, e.g. "PrjDiff2", which keeps keys unique. The
         ' owner project's index is skipped.
-        For i As Integer = 0 To lsAddPrj.Count - 1
-            Dim infWork As CPrjInfo = CType(lsAddPrj.Item(i), CPrjInfo)
+        For i As Integer = 0 To lstPrj.Count - 1
+            Dim infWork As CPrjInfo = CType(lstPrj.Item(i), CPrjInfo)
             ' SetOwnerPrj must be called before AddMenuDiff. With no owner set, Equals is called
             ' on Nothing and throws.
             If Not m_infOwnerPrj.Equals(infWork) Then
                 Me.AddMenu(v_sParentKey, infWork.PrjFilePath, v_sSubKey & i, infWork)
             End If
         Next
-        lsAddPrj = Nothing
     End Sub
 
     Protected Overrides Sub pRaiseClickEvent(ByVal v_sMenuKey As String, ByVal v_oTag As Object)
-        Dim sKey As EMenu
         ' An untagged entry is a plain item whose key is its EMenu number as text. A tagged entry
         ' is an other-project item whose tag is its CPrjInfo.
         If IsNothing(v_oTag) Then
-            sKey = CType(CInt(v_sMenuKey), EMenu)
-            RaiseEvent MenuClick(sKey, v_oTag)
+            RaiseEvent MenuClick(CType(CInt(v_sMenuKey), EMenu), v_oTag)
         Else
             ' Longer prefixes are tested inside shorter ones, since "PrjDiffNoCode" also starts
             ' with "PrjDiff" and "Prj". Testing them in the other order would report every entry

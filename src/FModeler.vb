@@ -106,12 +106,12 @@ Public Class FModeler
         End If
     End Sub
 
-    Private Sub FMainMdlMgr_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub FModeler_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         pChangeLang()
         CType(tabBase.SelectedTab.Tag, TModelerTreeView).Focus()
     End Sub
 
-    Private Sub FMainMdlMgr_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub FModeler_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         RemoveHandler CMainCtrl.TitleChanged, AddressOf pMain_TitleChanged
         trvBehavior.Term()
         trvWorker.Term()
@@ -121,7 +121,7 @@ Public Class FModeler
     ''' Keeps a 10 px margin right and bottom of the tabs and 8 px inside the pages. A 302x484
     ''' client gives tabBase 280x462 at (12,12).
     ''' </summary>
-    Private Sub FMainMdlMgr_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub FModeler_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         tabBase.Height = Me.ClientSize.Height - tabBase.Top - 10
         tabBase.Width = Me.ClientSize.Width - tabBase.Left - 10
         tabBehavior.Height = tabBase.ClientSize.Height - tabBehavior.Top - 10

@@ -62,22 +62,22 @@ Public Class PrjInfo
         CloseMdlMgrForm()
 
         '一時書き出しフォルダ作成
-        Dim l_sFolderLnk As String = MdlDirPath & "/__tmpmdl"
+        Dim l_sTmpDirPath As String = MdlDirPath & "/__tmpmdl"
 
         'モデル書き出し
-        StoreMdl(l_sFolderLnk)
+        StoreMdl(l_sTmpDirPath)
 
         'モデル初期化
         MdlCtrl.ClearMdlForce()
 
         'モデル読み込み
-        LoadMdl(l_sFolderLnk)
+        LoadMdl(l_sTmpDirPath)
 
         'モデル管理フォーム再表示
         ReviewMdlMgrForm()
 
         '一時書き出しフォルダ削除
-        CFileIo.Inst.DelDir(l_sFolderLnk)
+        CFileIo.Inst.DelDir(l_sTmpDirPath)
     End Sub
 
     '********************************************************************************

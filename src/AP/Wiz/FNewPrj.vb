@@ -123,17 +123,17 @@ Partial Public Class FNewPrj
     End Sub
 
     Private Sub btnPrjPath_BtnClick(sender As Object) Handles btnPrjPath.BtnClick
-        Dim strPath As String = MainCtrl.GetNewPrjPath
+        Dim sPath As String = MainCtrl.GetNewPrjPath
         ' An empty result leaves the current path unchanged.
-        If strPath.Length > 0 Then
-            txtPrjPath.Text = strPath
+        If sPath.Length > 0 Then
+            txtPrjPath.Text = sPath
         End If
     End Sub
 
     Private Sub btnFrPrjPath_BtnClick(sender As Object) Handles btnFrPrjPath.BtnClick
-        Dim strPath As String = CComAp.InputPrjPath(True, CMainWordRes.Inst.PRJ_FROM, "")
-        If strPath.Length > 0 Then
-            txtFrPrjPath.Text = strPath
+        Dim sPath As String = CComAp.InputPrjPath(True, CMainWordRes.Inst.PRJ_FROM, "")
+        If sPath.Length > 0 Then
+            txtFrPrjPath.Text = sPath
         End If
     End Sub
 #End Region
