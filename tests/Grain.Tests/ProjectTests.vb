@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-''' <summary>Jobs 1 to 9: start, new, open, recent, close, save, save as, exit.</summary>
+''' <summary>Start, new, open, recent, close, save, save as, exit.</summary>
 Public Class ProjectTests
 
     <Fact>

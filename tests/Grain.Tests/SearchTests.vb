@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-''' <summary>Job 13: Edit > Search, Edit > Replace > One word / Multi word.</summary>
+''' <summary>Edit > Search, Edit > Replace > One word / Multi word.</summary>
 Public Class SearchTests
 
     ''' <summary>A project with /Drive/Motor (behaviour Run) and /Drive/Pump (behaviour Stop).</summary>

@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-''' <summary>Jobs 11 and 12: import source into the model, and generate source from it.</summary>
+''' <summary>Import source into the model, and generate source from it.</summary>
 Public Class SourceTests
 
     Private Const GREET As String = "    public String greet(String name) {" & vbLf &

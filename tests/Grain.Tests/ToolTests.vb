@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-''' <summary>Jobs 14 to 18 (options, project configuration, windows, help, font boxes) and the hidden menus.</summary>
+''' <summary>Options, project configuration, windows, help, the font boxes and the hidden menus.</summary>
 Public Class ToolTests
 
     Private Function AddComp(ByVal v_sNm As String, ByVal v_sBeh As String, ByVal v_sCode As String) As CModelerTreeNode
