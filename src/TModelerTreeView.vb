@@ -212,15 +212,15 @@ Partial Public Class TModelerTreeView
     ''' <summary>
     ''' データリストからツリーを作成する
     ''' </summary>
-    ''' <param name="v_acsDfdList"></param>
+    ''' <param name="v_acsRecList"></param>
     ''' <param name="v_oParentNode"></param>
-    Protected Sub pMakeDtAcsTree(ByVal v_acsDfdList As CNodeList, ByVal v_oParentNode As CModelerTreeNode)
-        Dim listElm As CBaseList = v_acsDfdList
+    Protected Sub pMakeDtAcsTree(ByVal v_acsRecList As CNodeList, ByVal v_oParentNode As CModelerTreeNode)
+        Dim listElm As CBaseList = v_acsRecList
         ' 名前でソート
-        If v_acsDfdList.Count > 1 Then
+        If v_acsRecList.Count > 1 Then
             ' Lists of zero or one element are used as given. Only longer lists are copied into
             ' name order.
-            listElm = v_acsDfdList.MakeNmSortedList()
+            listElm = v_acsRecList.MakeNmSortedList()
         End If
 
         'すべてのデータに対してノードを追加

@@ -31,8 +31,7 @@ Friend Class TModelerTreeViewBehavior
         With m_tndRootNode.Nodes
             Dim iCnt As Integer
             For iCnt = 0 To .Count - 1
-                Dim ndTmp As CTreeViewNode = CType(.Item(iCnt), CTreeViewNode)
-                ndTmp.Expand()
+                .Item(iCnt).Expand()
             Next
         End With
     End Sub
