@@ -620,7 +620,6 @@ Public Class CModelerTreeNode
             Case ENodeKind.MDL_DATA
                 If HasMdlTitle Then
                     Me.Text = Me.MdlInfo.TitleWithStat
-                    Me.Text = Me.MdlInfo.Nm + Me.MdlInfo.SharedStat
                 Else
                     Me.Text = m_sFixedTitle + Me.MdlInfo.SharedStat
                 End If
